@@ -58,7 +58,7 @@ Friend Class Form1
 		If FileExists(iniFile) = False Then
 			WriteDefault()
 		End If
-		BG.Image = System.Drawing.Image.FromFile(VB6.GetPath & "\Skins\" & ReadINI("Skin", "Background", iniFile))
+		BG.Image = System.Drawing.Image.FromFile(System.IO.Path.GetFullPath(VB6.GetPath & "\Skins\" & ReadINI("Skin", "Background", iniFile)))
 		' The form takes the image size, so every Auto value below follows from it. A 400x300
 		' image gives bar width 260, top 240, left 70.
 		Me.Width = BG.Image.Width
