@@ -70,11 +70,11 @@ Module SplashMOD
         Dim a As Short
         a = 10
         ' There is no delay between steps. With defaults 240 and 5 the alpha runs 15, 20 and so
-        ' on, ending at 245.
+        ' on, ending at 240.
         Do While a <= Final
             ' Fade Speed is reread from the file on every step.
             a = CShort(a + CInt(ReadINI("Skin", "Fade Speed", VB6.GetPath & "\settings.ini")))
-            MakeTransparent(What.Handle.ToInt32, a)
+            MakeTransparent(What.Handle.ToInt32, System.Math.Min(a, Final))
         Loop
     End Sub
     Public Sub FadeOut(ByRef What As System.Windows.Forms.Form, ByRef UnldForm As Boolean)
