@@ -43,8 +43,6 @@ unsigned int GetPrivateProfileStringA(const char *section, const char *key, cons
     }
     if (file)
         fclose(file);
-    if (size == 0)
-        return 0;
     length = strlen(value);
     if (length > size - 1)
         length = size - 1;

@@ -4,8 +4,6 @@
 #include <X11/Xatom.h>
 #include <X11/Xlib.h>
 
-#define LWA_ALPHA 2
-
 static struct { int window, index, value; } longs[256];
 static int longCount;
 
@@ -36,7 +34,6 @@ int SetWindowLongA(int window, int index, int value)
         slot = longCount++;
         longs[slot].window = window;
         longs[slot].index = index;
-        longs[slot].value = 0;
     }
     previous = longs[slot].value;
     longs[slot].value = value;
@@ -50,8 +47,6 @@ int SetLayeredWindowAttributes(int window, int colorKey, unsigned char alpha, in
     unsigned int childCount;
     unsigned long opacity = alpha * (0xFFFFFFFFul / 255);
 
-    if (!(flags & LWA_ALPHA))
-        return 1;
     if (!display && !(display = XOpenDisplay(NULL)))
         return 0;
     while (XQueryTree(display, topLevel, &root, &parent, &children, &childCount)) {
