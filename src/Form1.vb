@@ -99,7 +99,7 @@ Friend Class Form1
 		On Error Resume Next
 		' The speed is reread on every 500 ms tick. At speed 1 the bar reaches 100 after about 100
 		' ticks, roughly 50 seconds.
-		PBar.Value = PBar.Value + ReadINI("Skin", "Progress Speed", iniFile)
+		PBar.Value = System.Math.Min(PBar.Value + ReadINI("Skin", "Progress Speed", iniFile), PBar.Maximum)
 		If PBar.Value > 99 Then
 			Me.Close()
 		End If

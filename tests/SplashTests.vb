@@ -99,7 +99,7 @@ Public Class SplashTests
 
     <Fact>
     Public Sub AFilledBarEndsTheProgram()
-        WriteSettings("25")
+        WriteSettings("30")
         Assert.Equal(0, RunSplash(""))
     End Sub
 
