@@ -19,15 +19,15 @@ Partial Class Form1
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
-        Me.Timer_Renamed = New System.Windows.Forms.Timer(Me.components)
+        Me.ProgressTimer = New System.Windows.Forms.Timer(Me.components)
         Me.BG = New System.Windows.Forms.PictureBox
         Me.PBar = New System.Windows.Forms.ProgressBar
         Me.SuspendLayout()
         '
-        'Timer_Renamed
+        'ProgressTimer
         '
-        Me.Timer_Renamed.Enabled = True
-        Me.Timer_Renamed.Interval = 500
+        Me.ProgressTimer.Enabled = True
+        Me.ProgressTimer.Interval = 500
         '
         'BG
         '
@@ -69,9 +69,8 @@ Partial Class Form1
 
     End Sub
     Public ToolTip1 As System.Windows.Forms.ToolTip
-    Public WithEvents Timer_Renamed As System.Windows.Forms.Timer
+    Public WithEvents ProgressTimer As System.Windows.Forms.Timer
     Public WithEvents BG As System.Windows.Forms.PictureBox
-    Friend WithEvents ProgressbarBar1 As System.Windows.Forms.ProgressBar
     Friend WithEvents PBar As System.Windows.Forms.ProgressBar
 
 End Class

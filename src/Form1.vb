@@ -95,7 +95,7 @@ Friend Class Form1
 		End 'unload every thing
 	End Sub
 
-	Private Sub Timer_Renamed_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer_Renamed.Tick
+	Private Sub ProgressTimer_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ProgressTimer.Tick
 		On Error Resume Next
 		' The speed is reread on every 500 ms tick. At speed 1 the bar reaches 100 after about 100
 		' ticks, roughly 50 seconds.

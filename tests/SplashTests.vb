@@ -35,7 +35,7 @@ Public Class SplashTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Splash IsNot Nothing Then
-            Splash.Timer_Renamed.Enabled = False
+            Splash.ProgressTimer.Enabled = False
             Splash.Dispose()
             Windows.Forms.Application.DoEvents()
         End If
