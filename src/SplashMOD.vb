@@ -40,7 +40,6 @@ Module SplashMOD
     Public Function MakeTransparent(ByVal hWnd As Integer, ByRef Perc As Short) As Integer
         On Error Resume Next
         'this code accualy sets the form transparent
-        On Error Resume Next
         ' Perc is an alpha from 0 (invisible) to 255 (opaque). The result is 1 when out of range,
         ' 2 on error, otherwise 0.
         If (Perc < 0 Or Perc > 255) Then
@@ -49,11 +48,10 @@ Module SplashMOD
         End If
         Dim hInt As Integer
         hInt = GetWindowLong(hWnd, GWL_EXSTYLE)
-        Dim nRet As Integer
         ' The layered style must be set before SetLayeredWindowAttributes has any effect.
         hInt = hInt Or WS_EX_LAYERED
-        nRet = SetWindowLong(hWnd, GWL_EXSTYLE, hInt)
-        Call SetLayeredWindowAttributes(hWnd, 0, CByte(Perc), LWA_ALPHA)
+        Call SetWindowLong(hWnd, GWL_EXSTYLE, hInt)
+        Call SetLayeredWindowAttributes(hWnd, 0, Perc, LWA_ALPHA)
         If Err.Number <> 0 Then
             MakeTransparent = 2
         End If
@@ -61,10 +59,8 @@ Module SplashMOD
     Public Sub FadeIn(ByRef What As System.Windows.Forms.Form, ByRef Final As Short)
         On Error Resume Next
         'this transforms the form in from nothing to what you set it as in the ini file
-        Dim Temp As Integer
-        Temp = What.Handle.ToInt32
         ' Alpha 0 before Show keeps the form from flashing fully opaque.
-        MakeTransparent(Temp, 0) 'make the form invisible so you can see real start of fade
+        MakeTransparent(What.Handle.ToInt32, 0) 'make the form invisible so you can see real start of fade
         What.Show()
         System.Windows.Forms.Application.DoEvents()
         Dim a As Short
@@ -73,25 +69,23 @@ Module SplashMOD
         ' on, ending at 240.
         Do While a <= Final
             ' Fade Speed is reread from the file on every step.
-            a = CShort(a + CInt(ReadINI("Skin", "Fade Speed", VB6.GetPath & "\settings.ini")))
+            a = a + CInt(ReadINI("Skin", "Fade Speed", VB6.GetPath & "\settings.ini"))
             MakeTransparent(What.Handle.ToInt32, System.Math.Min(a, Final))
         Loop
     End Sub
     Public Sub FadeOut(ByRef What As System.Windows.Forms.Form, ByRef UnldForm As Boolean)
         On Error Resume Next
         'this fades the form out from what you set it as in the ini file to nothing
-        Dim Temp As Integer
-        Temp = What.Handle.ToInt32
         ' With defaults 240 and 5 the alpha drops 235, 230 and so on, ending at 5.
-        MakeTransparent(Temp, ReadINI("Skin", "Transperency", VB6.GetPath & "\settings.ini"))
+        MakeTransparent(What.Handle.ToInt32, ReadINI("Skin", "Transperency", VB6.GetPath & "\settings.ini"))
         Dim a As Short
         a = ReadINI("Skin", "Transperency", VB6.GetPath & "\settings.ini")
         Do While a >= 10
-            a = CShort(a - ReadINI("Skin", "Fade Speed", VB6.GetPath & "\settings.ini"))
+            a = a - ReadINI("Skin", "Fade Speed", VB6.GetPath & "\settings.ini")
             MakeTransparent(What.Handle.ToInt32, a)
         Loop
     End Sub
-    Public Function WriteDefault()
+    Public Sub WriteDefault()
         ' File number 1 is shared with FileExists. The key spellings written here must match what
         ' the readers ask for.
         FileOpen(1, VB6.GetPath & "\settings.ini", OpenMode.Output)
@@ -107,7 +101,7 @@ Module SplashMOD
         PrintLine(1, "Top = Auto")
         PrintLine(1, "Left = Auto")
         FileClose(1)
-    End Function
+    End Sub
     Public Function FileExists(ByRef FullFileName As String) As Boolean
         ' Any failure to open counts as the file not existing.
         On Error GoTo L0
