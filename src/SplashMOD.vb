@@ -37,12 +37,12 @@ Module SplashMOD
         X = getprivateprofilestring(Section, KeyName, "", Temp, Len(Temp), FileName)
         ReadINI = Microsoft.VisualBasic.Left(Temp, X)
     End Function
-    Public Function MakeTransparent(ByVal hWnd As Integer, ByRef Perc As Short) As Integer
+    Public Function MakeTransparent(ByVal hWnd As Integer, ByRef Alpha As Short) As Integer
         On Error Resume Next
         'this code accualy sets the form transparent
-        ' Perc is an alpha from 0 (invisible) to 255 (opaque). The result is 1 when out of range,
+        ' Alpha runs from 0 (invisible) to 255 (opaque). The result is 1 when out of range,
         ' 2 on error, otherwise 0.
-        If (Perc < 0 Or Perc > 255) Then
+        If (Alpha < 0 Or Alpha > 255) Then
             MakeTransparent = 1
             Exit Function
         End If
@@ -51,7 +51,7 @@ Module SplashMOD
         ' The layered style must be set before SetLayeredWindowAttributes has any effect.
         hInt = hInt Or WS_EX_LAYERED
         Call SetWindowLong(hWnd, GWL_EXSTYLE, hInt)
-        Call SetLayeredWindowAttributes(hWnd, 0, Perc, LWA_ALPHA)
+        Call SetLayeredWindowAttributes(hWnd, 0, Alpha, LWA_ALPHA)
         If Err.Number <> 0 Then
             MakeTransparent = 2
         End If
@@ -104,11 +104,11 @@ Module SplashMOD
     End Sub
     Public Function FileExists(ByRef FullFileName As String) As Boolean
         ' Any failure to open counts as the file not existing.
-        On Error GoTo L0
+        On Error GoTo NotFound
         FileOpen(1, FullFileName, OpenMode.Input)
         FileClose(1)
         Return True
-L0:
+NotFound:
         Return False
     End Function
 End Module
