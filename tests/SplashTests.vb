@@ -1,4 +1,4 @@
-' One test a job of ../shared/JOBS.md, through Form1 and SplashMOD as the program joins them. Closing Form1
+' One test for each thing the splash does, through Form1 and SplashMOD as the program joins them. Closing Form1
 ' ends the process (End), so closing is tested on SplashPanel.exe started as its own process.
 Public Class SplashTests
     Implements IDisposable
